@@ -1,0 +1,101 @@
+using DevExpress.XtraEditors;
+using DevExpress.XtraEditors.DXErrorProvider;
+using DevExpress.XtraEditors.Repository;
+using DevExpress.XtraTreeList;
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+using System.Xml;
+
+namespace SetSelectPara
+{
+    public partial class SetMSitePara : UserControl
+    {
+        private Panel panel1;
+        private LabelControl labelControl1;
+        private SimpleButton btnSearch;
+        private ComboBoxEdit comboBoxEdit1;
+        private LabelControl labelControl2;
+        private TreeList treeList1;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn1;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn2;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn3;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn4;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn5;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn6;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn7;
+        private RepositoryItemCheckEdit repositoryItemCheckEdit1;
+        private LabelControl labelControl3;
+        private LabelControl labelControl4;
+        private LabelControl labelControl5;
+        private LabelControl labelControl6;
+        private LabelControl labelControl7;
+        private DevExpress.XtraTreeList.Columns.TreeListColumn treeListColumn8;
+        private DevExpress.Utils.ImageCollection imageCollection1;
+        private MemoEdit memoEdit1;
+        private ComboBoxEdit comboBoxEdit2;
+        private ComboBoxEdit comboBoxEdit3;
+        private LabelControl labelControl8;
+        private LabelControl labelControl9;
+        private ComboBoxEdit comboBoxEdit4;
+        private LabelControl labelControl10;
+        private CheckEdit checkEdit1;
+        private WebBrowser webBrowser1;
+        private ComboBoxEdit comboBoxEdit5;
+        private LabelControl labelControl11;
+        private LabelControl labelControl12;
+        private LabelControl labelControl13;
+        private LabelControl labelControl14;
+        private LabelControl labelControl15;
+        private LabelControl labelControl16;
+        private LabelControl labelControl17;
+        private LabelControl labelControl18;
+        private PanelControl panelControl1;
+        private UserHandler OnEvent;
+        private XmlDocument m_xcl;
+        private XmlDocument m_xclSet;
+        private int m_intPower;
+        public string[] m_arrSourceSearchRst;
+        public int m_intUrlCount;
+        public string[] m_arrUrl;
+        public string[] m_arrTaskName;
+        public string[] m_arrUseUTF8;
+        public event UserHandler OnSearchClick;
+        private IContainer components = null;
+
+        /// <summary>
+        /// User control that edits search-site and task settings; the constructor loads the XML
+        /// settings and fills the combo boxes before the control is shown.
+        /// </summary>
+        public SetMSitePara()
+        {
+            this.InitializeComponent();
+            // The XML must be loaded before pLoadCombobox runs, since the combo boxes are filled
+            // from it.
+            this.LoadXmlFile("");
+            this.pLoadCombobox();
+        }
+
+        /// <summary>
+        /// The button is named for search, but all it does here is save the settings back to the
+        /// XML file.
+        /// </summary>
+        private void btnSearch_Click(object sender, EventArgs e)
+        {
+            saveXmlFile();
+        }
+
+        private void SetMSitePara_Load(object sender, EventArgs e)
+        {
+        }
+
+        /// <summary>
+        /// Every change of the focused tree node rebinds the task table, so the table always
+        /// follows the selected node.
+        /// </summary>
+        private void treeList1_FocusedNodeChanged(object sender, FocusedNodeChangedEventArgs e)
+        {
+            this.pBandTask2Table();
+        }
+    }
+}
