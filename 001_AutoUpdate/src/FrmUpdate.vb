@@ -22,18 +22,24 @@ Partial Public Class FrmUpdate
                 showYesNo = "No"
                 Me.Visible = False
                 Me.TopLevel = False
+                Me.CreateHandle()
             End If
+        End If
+        '传入的值0为需要传入给主程序的值
+        If args.Length >= 3 Then
+            kingdeeArgs = args(2)
         End If
         '
         If args.Length >= 2 Then
             '传入的值1为直接更新和不更新只运行主程序
             If args(1).ToLower = "1" Then
                 BeginUpdate()
+            Else
+                BeginUpdate()
+                ReadXml()
+                StartSoft()
+                Environment.Exit(0)
             End If
-        End If
-        '传入的值0为需要传入给主程序的值
-        If args.Length >= 3 Then
-            kingdeeArgs = args(2)
         End If
     End Sub
 
@@ -119,13 +125,7 @@ Partial Public Class FrmUpdate
                         Label3.Text = "您已经是最新版了..."
                         If TipsYesNo2 = True Then '无更新文件，如果不是通过komysql调用则在不重启进程的情况下结束更新
                             If MessageBox.Show("没有可用新版文件！是否重新启动程序？", "友商提示", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
-                                Try
-                                    System.Diagnostics.Process.Start(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\" & SoftName & ".exe", kingdeeArgs)
-
-
-                                Catch ex As Exception
-                                    MessageBox.Show(ex.Message, "警告", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                                End Try
+                                StartSoft()
                             End If
                         End If
                         Application.Exit()
@@ -171,19 +171,22 @@ Partial Public Class FrmUpdate
     End Sub
 
 
+    '启动主程序，并把调用者传入的值交给它
+    Private Sub StartSoft()
+        Try
+            System.Diagnostics.Process.Start(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\" & SoftName & ".exe", kingdeeArgs)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "警告", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
     Private Sub BeginUpdateFiles()
         Button2.Enabled = False
         If Lv_List.Items.Count = 0 Then
             If TipsYesNO = True Then
 
                 If MessageBox.Show("没有可用新版文件！是否重新启动程序？", "友商提示", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
-                    Try
-                        System.Diagnostics.Process.Start(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\" & SoftName & ".exe", kingdeeArgs)
-
-                    Catch ex As Exception
-                        MessageBox.Show(ex.Message, "警告", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
-                    End Try
+                    StartSoft()
                 End If
             End If
             Application.Exit()
@@ -358,13 +361,7 @@ Partial Public Class FrmUpdate
 
         If TipsYesNo2 = True Then
             If iProcess = 0 Then
-                Try
-                    System.Diagnostics.Process.Start(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\" & SoftName & ".exe", kingdeeArgs)
-
-
-                Catch ex As Exception
-                    MessageBox.Show(ex.Message, "警告", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End Try
+                StartSoft()
             End If
         End If
 
@@ -397,7 +394,13 @@ Partial Public Class FrmUpdate
         Dim xmlcomcell As New XmlDocument
         xmlcomcell.XmlResolver = Nothing
         xmlcomcell.Load((If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\source\COMCELL.dll"))
-        Process.Start(xmlcomcell("AgentReadInterface")("SoftWeb").InnerText)
+        Dim softWeb As String = xmlcomcell("AgentReadInterface")("SoftWeb").InnerText
+        Try
+            Process.Start(softWeb)
+        Catch ex As System.ComponentModel.Win32Exception
+            'Mono 在 Linux 上找到 xdg-open 后并不调用它，这里直接交给 xdg-open
+            Process.Start("xdg-open", softWeb)
+        End Try
     End Sub
 
     Private Sub ReadXml()

@@ -3,7 +3,7 @@ Module Program
     ''' 应用程序的主入口点。
     ''' </summary>
     <STAThread> _
-    Private Sub Main(ByVal args() As String)
+    Public Sub Main(ByVal args() As String)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
 
