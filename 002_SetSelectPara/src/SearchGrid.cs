@@ -1,12 +1,15 @@
 using System;
 using System.ComponentModel;
 using System.Data;
+using System.Data.OleDb;
 using System.Runtime.InteropServices;
 using System.Threading;
 using System.Windows.Forms;
 
 namespace SetSelectPara
 {
+    public delegate void ReSetTaskCount(object sender, EventArgs e);
+
     [ComVisible(true)]
     public partial class SearchGrid : UserControl
     {
@@ -120,9 +123,39 @@ namespace SetSelectPara
 
         private void gridControl1_Click(object sender, EventArgs e)
         {
-            // Every click on the grid refreshes the row whose task ID is "7", whichever row was
-            // clicked.
-            this.ReflashRowByTaskID("7");
+            // A click on the grid reads the clicked row's task again.
+            DataRowView row = gridControl1.CurrentRow == null ? null : gridControl1.CurrentRow.DataBoundItem as DataRowView;
+            if (row != null)
+            {
+                this.ReflashRowByTaskID(row["TaskID"].ToString());
+            }
+        }
+
+        /// <summary>
+        /// Fills m_dt from the Task table, keyed on TaskID, and shows it in the grid through dv.
+        /// </summary>
+        private void InitGrid()
+        {
+            m_dt = new DataTable();
+            using (OleDbDataAdapter adapter = new OleDbDataAdapter("SELECT * FROM Task", m_strConString))
+            {
+                adapter.MissingSchemaAction = MissingSchemaAction.AddWithKey;
+                adapter.Fill(m_dt);
+            }
+            dv = new DataView(m_dt);
+            gridControl1.DataSource = dv;
+        }
+
+        /// <summary>
+        /// Reads one task again; since m_dt is keyed on TaskID, Fill updates that task's row.
+        /// </summary>
+        private void ReflashRowByTaskID(string taskID)
+        {
+            using (OleDbDataAdapter adapter = new OleDbDataAdapter("SELECT * FROM Task WHERE TaskID = ?", m_strConString))
+            {
+                adapter.SelectCommand.Parameters.AddWithValue("TaskID", taskID);
+                adapter.Fill(m_dt);
+            }
         }
 
         private void gridView1_FocusedRowChanged(object sender, EventArgs e)

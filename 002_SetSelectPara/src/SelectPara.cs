@@ -3,10 +3,13 @@ using System.ComponentModel;
 using System.Runtime.InteropServices;
 using System.ComponentModel;
 using System.Windows.Forms;
+using System.Xml;
 
 
 namespace SetSelectPara
 {
+    public delegate void UserHandler(object sender, EventArgs e);
+
     [ComVisible(true)]
     public partial class SelectPara : UserControl
     {
@@ -51,6 +54,22 @@ namespace SetSelectPara
 
         private void SelectPara_Load(object sender, EventArgs e)
         {
+        }
+
+        /// <summary>
+        /// Takes the first site of the site list and opens its page.
+        /// </summary>
+        private void LoadSite()
+        {
+            XmlElement site = (XmlElement)SiteList.Load().SelectSingleNode("//Site[@Url]");
+            m_strSourceUrl = site.GetAttribute("Url");
+            m_strSourceUrlOrig = m_strSourceUrl;
+            m_strSourceParaPath = site.GetAttribute("ParaPath");
+            m_strSourceSearchRule = site.GetAttribute("SearchRule");
+            m_strSourceSearchRst = site.GetAttribute("SearchRst");
+            m_strJS = site.GetAttribute("JS");
+            m_strUseUTF8 = site.GetAttribute("UseUTF8");
+            this.webBrowser1.Navigate(m_strSourceUrl);
         }
 
         //设置权限

@@ -79,5 +79,40 @@ namespace SetSelectPara
         {
             SendData();
         }
+
+        private void loadXmlFile()
+        {
+            m_xcl = SiteList.Load();
+            pLoadData("");
+        }
+
+        /// <summary>
+        /// Shows the sites whose Name holds filter; "" shows them all.
+        /// </summary>
+        private void pLoadData(string filter)
+        {
+            SiteList.Fill(treeList1, m_xcl, filter);
+        }
+
+        /// <summary>
+        /// Hands the focused site's fields to the caller and hides the form.
+        /// </summary>
+        private void SendData()
+        {
+            DevExpress.XtraTreeList.Nodes.TreeListNode node = treeList1.FocusedNode;
+            if (node == null)
+            {
+                return;
+            }
+            m_strSourceID = node.GetValue("ID").ToString();
+            m_strSourceName = node.GetValue("Name").ToString();
+            m_strSourceUrl = node.GetValue("Url").ToString();
+            m_strSourceParaPath = node.GetValue("ParaPath").ToString();
+            m_strSourceSearchRule = node.GetValue("SearchRule").ToString();
+            m_strSourceSearchRst = node.GetValue("SearchRst").ToString();
+            m_strJS = node.GetValue("JS").ToString();
+            this.DialogResult = DialogResult.OK;
+            this.Hide();
+        }
     }
 }

@@ -2,8 +2,11 @@ using DevExpress.XtraEditors;
 using DevExpress.XtraEditors.DXErrorProvider;
 using DevExpress.XtraEditors.Repository;
 using DevExpress.XtraTreeList;
+using DevExpress.XtraTreeList.Nodes;
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
+using System.IO;
 using System.Windows.Forms;
 using System.Xml;
 
@@ -77,12 +80,12 @@ namespace SetSelectPara
         }
 
         /// <summary>
-        /// The button is named for search, but all it does here is save the settings back to the
-        /// XML file.
+        /// Saves the settings back to the XML file, then tells the host that a search was asked for.
         /// </summary>
         private void btnSearch_Click(object sender, EventArgs e)
         {
             saveXmlFile();
+            OnSearchClick?.Invoke(this, e);
         }
 
         private void SetMSitePara_Load(object sender, EventArgs e)
@@ -96,6 +99,81 @@ namespace SetSelectPara
         private void treeList1_FocusedNodeChanged(object sender, FocusedNodeChangedEventArgs e)
         {
             this.pBandTask2Table();
+        }
+
+        private static string SettingsPath
+        {
+            get { return Path.Combine(Application.StartupPath, "source", "SetMSitePara.xml"); }
+        }
+
+        private ComboBoxEdit[] Comboboxes
+        {
+            get { return new ComboBoxEdit[] { comboBoxEdit1, comboBoxEdit2, comboBoxEdit3, comboBoxEdit4, comboBoxEdit5 }; }
+        }
+
+        /// <summary>
+        /// Loads the site list into the tree, showing the sites whose Name holds filter, and the
+        /// settings, one element for each setting control, named as the control is.
+        /// </summary>
+        private void LoadXmlFile(string filter)
+        {
+            m_xcl = SiteList.Load();
+            SiteList.Fill(treeList1, m_xcl, filter);
+            m_xclSet = new XmlDocument();
+            m_xclSet.Load(SettingsPath);
+        }
+
+        private void pLoadCombobox()
+        {
+            foreach (ComboBoxEdit combobox in Comboboxes)
+            {
+                XmlElement setting = m_xclSet.DocumentElement[combobox.Name];
+                foreach (XmlNode item in setting.SelectNodes("Item"))
+                {
+                    combobox.Items.Add(item.InnerText);
+                }
+                combobox.Text = setting.GetAttribute("Value");
+            }
+            memoEdit1.Text = m_xclSet.DocumentElement["memoEdit1"].GetAttribute("Value");
+            checkEdit1.Checked = bool.Parse(m_xclSet.DocumentElement["checkEdit1"].GetAttribute("Value"));
+        }
+
+        private void saveXmlFile()
+        {
+            foreach (ComboBoxEdit combobox in Comboboxes)
+            {
+                m_xclSet.DocumentElement[combobox.Name].SetAttribute("Value", combobox.Text);
+            }
+            m_xclSet.DocumentElement["memoEdit1"].SetAttribute("Value", memoEdit1.Text);
+            m_xclSet.DocumentElement["checkEdit1"].SetAttribute("Value", checkEdit1.Checked.ToString());
+            m_xclSet.Save(SettingsPath);
+        }
+
+        /// <summary>
+        /// The task table: the focused node and every site under it that has a Url.
+        /// </summary>
+        private void pBandTask2Table()
+        {
+            List<TreeListNode> tasks = new List<TreeListNode>();
+            AddTasks(treeList1.FocusedNode, tasks);
+            string[] Values(string fieldName) => tasks.ConvertAll(task => task.GetValue(fieldName).ToString()).ToArray();
+            m_arrUrl = Values("Url");
+            m_arrTaskName = Values("Name");
+            m_arrUseUTF8 = Values("UseUTF8");
+            m_arrSourceSearchRst = Values("SearchRst");
+            m_intUrlCount = tasks.Count;
+        }
+
+        private static void AddTasks(TreeListNode node, List<TreeListNode> tasks)
+        {
+            if (node.GetValue("Url").ToString() != "")
+            {
+                tasks.Add(node);
+            }
+            foreach (TreeListNode child in node.Nodes)
+            {
+                AddTasks(child, tasks);
+            }
         }
     }
 }
