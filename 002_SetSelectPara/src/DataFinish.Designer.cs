@@ -1,22 +1,10 @@
-using System;
-
 namespace SetSelectPara
 {
     partial class DataFinish
     {
         private void InitializeComponent()
         {
-            this.btnCancel = new DevExpress.XtraEditors.SimpleButton();
-            this.SuspendLayout();
-            this.btnCancel.Location = new System.Drawing.Point(300, 220);
-            this.btnCancel.Name = "btnCancel";
-            this.btnCancel.Text = "取消";
-            this.btnCancel.Click += new EventHandler(this.btnCancel_Click);
-            this.ClientSize = new System.Drawing.Size(400, 260);
-            this.Controls.Add(this.btnCancel);
-            this.Name = "DataFinish";
-            this.Text = "数据后处理";
-            this.ResumeLayout(false);
+            this.btnCancel = CancelDialog.Lay(this, "数据后处理", this.btnCancel_Click);
         }
     }
 }
