@@ -35,7 +35,7 @@ Partial Public Class FrmUpdate
             If args(1).ToLower = "1" Then
                 BeginUpdate()
             Else
-                BeginUpdate()
+                BeginUpdate() '给出 UpdateList.xml 的位置，ReadXml 从中读出主程序名
                 ReadXml()
                 StartSoft()
                 Environment.Exit(0)
