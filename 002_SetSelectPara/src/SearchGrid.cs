@@ -124,7 +124,7 @@ namespace SetSelectPara
         private void gridControl1_Click(object sender, EventArgs e)
         {
             // A click on the grid reads the clicked row's task again.
-            DataRowView row = gridControl1.CurrentRow == null ? null : gridControl1.CurrentRow.DataBoundItem as DataRowView;
+            DataRowView row = gridControl1.CurrentRow?.DataBoundItem as DataRowView;
             if (row != null)
             {
                 this.ReflashRowByTaskID(row["TaskID"].ToString());
