@@ -48,7 +48,7 @@ Partial Public Class FrmUpdate
         '此处修改 待解决起始目录 带"\"结尾的如 c:\ 
         UpdateFilePath = If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\UpdateList.xml"
         DownFliePath = (If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\UpdateFile\")
-        UpdateDownList = New Hashtable
+        UpdateDownList = New Collections.Specialized.OrderedDictionary
         Updatelist = New Hashtable
         InitializeComponent()
     End Sub
@@ -64,7 +64,7 @@ Partial Public Class FrmUpdate
     Private s As Integer
 
     Private theNodeList As XmlNodeList
-    Private UpdateDownList As Hashtable
+    Private UpdateDownList As Collections.Specialized.OrderedDictionary
     Private UpdateFilePath As String
     Private Updatelist As Hashtable
     Private Updateserver As String
