@@ -137,7 +137,7 @@ Partial Public Class FrmUpdate
                     BeginUpdateFiles()
                 ElseIf Str1 = 888 Then
                     Timer1.Enabled = False
-                Else
+                ElseIf Str3 > 0 Then '服务器没给长度(-1)时不显示进度
                     Lv_List.Items.Item(Str1).SubItems.Item(3).Text = (Mid(Str2 / Str3 * 100, 1, 5) & "%")
                     ProgressBar1.Value = Str2 / Str3 * 100
                 End If
@@ -241,7 +241,8 @@ Partial Public Class FrmUpdate
 
     Private Function DownFile(ByVal URL As String, ByVal Filename As String, ByVal n As Integer) As Boolean
         Dim Myrq As HttpWebRequest
-        Dim Myrp As HttpWebResponse
+        Dim Myrp As HttpWebResponse = Nothing
+        Dim fs As FileStream = Nothing
         Dim i As Long
         If Not (URL = "") Then
             Try
@@ -258,7 +259,7 @@ Partial Public Class FrmUpdate
                 End If
 
 
-                Dim fs As New FileStream(Filename, FileMode.Create)
+                fs = New FileStream(Filename, FileMode.Create)
                 Dim nReadSize As Long = 0
                 Dim buffer(1024) As Byte
                 Dim nRead As Integer = Myrs.Read(buffer, 0, buffer.Length)
@@ -277,6 +278,9 @@ Partial Public Class FrmUpdate
                 Return True
             Catch ex As Exception
                 Return False
+            Finally
+                If fs IsNot Nothing Then fs.Close()
+                If Myrp IsNot Nothing Then Myrp.Close()
             End Try
         Else
             Return True
@@ -290,6 +294,7 @@ Partial Public Class FrmUpdate
         Dim e As IDictionaryEnumerator = UpdateDownList.GetEnumerator
         Dim i As Integer = 0
         Dim ischeck As Boolean = True
+        Dim allDown As Boolean = True
         While e.MoveNext
 
             Dim de As DictionaryEntry = CType(e.Current, DictionaryEntry)
@@ -307,6 +312,7 @@ Partial Public Class FrmUpdate
             End If
 
             If (ischeck = False) Then   'Delete不存在的文件
+                allDown = False
                 Try
                     If (System.IO.File.Exists(de.Value.ToString()) = True) Then
                         Kill(de.Value.ToString())
@@ -323,6 +329,8 @@ Partial Public Class FrmUpdate
         End While
 
         Try
+            '有文件没下载成功时不装新的列表，下次再下载它
+            If Not allDown Then File.Delete(DownFliePath & "UpdateList.xml")
             '复制目录结构和文件
             Dim root As New DirectoryInfo(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\UpdateFile\")
             Dim myroot As New DirectoryInfo(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\")

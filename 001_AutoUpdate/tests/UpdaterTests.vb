@@ -5,14 +5,15 @@ Imports Xunit
 
 ''' <summary>
 ''' Runs AutoUpdate.exe as a process, the way it is run, in a fresh app folder of its own, against
-''' the test's own update server: an HttpListener on 127.0.0.1 that serves the files in served.
+''' the test's own update server on 127.0.0.1, which serves the files in served.
 ''' </summary>
 Public Class UpdaterTests
     Implements IDisposable
 
     Private ReadOnly app As String = Path.Combine(Path.GetTempPath(), "autoupdate-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly server As New HttpListener()
+    Private ReadOnly server As New TcpListener(IPAddress.Loopback, 0)
     Private ReadOnly served As New Dictionary(Of String, String)
+    Private ReadOnly cut As New HashSet(Of String)
     Private ReadOnly requested As New List(Of String)
     Private ReadOnly serverUrl As String
 
@@ -25,41 +26,43 @@ Public Class UpdaterTests
         '主程序的替身：记下收到的参数
         IO.File.WriteAllText(Path.Combine(app, "MainApp.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" > ""$(dirname ""$0"")/started.txt""" & vbLf)
         Process.Start("chmod", "+x " & Path.Combine(app, "MainApp.exe")).WaitForExit()
-        Dim port As New TcpListener(IPAddress.Loopback, 0)
-        port.Start()
-        serverUrl = "http://127.0.0.1:" & CType(port.LocalEndpoint, IPEndPoint).Port & "/"
-        port.Stop()
-        server.Prefixes.Add(serverUrl)
         server.Start()
+        serverUrl = "http://127.0.0.1:" & CType(server.LocalEndpoint, IPEndPoint).Port & "/"
         Dim serving As New Thread(AddressOf Serve)
         serving.IsBackground = True
         serving.Start()
     End Sub
 
+    ''' <summary>
+    ''' Answers each request in chunks, with no length, as a server that streams does; a name in cut
+    ''' has its first answer broken off after the first chunk.
+    ''' </summary>
     Private Sub Serve()
         Try
             While True
-                Dim context As HttpListenerContext = server.GetContext()
-                Dim name As String = context.Request.Url.AbsolutePath.Substring(1)
-                SyncLock requested
-                    requested.Add(name)
-                End SyncLock
-                If served.ContainsKey(name) Then
-                    Dim body As Byte() = Text.Encoding.UTF8.GetBytes(served(name))
-                    context.Response.ContentLength64 = body.Length
-                    context.Response.OutputStream.Write(body, 0, body.Length)
-                Else
-                    context.Response.StatusCode = 404
-                End If
-                context.Response.Close()
+                Using client As TcpClient = server.AcceptTcpClient()
+                    Dim stream As NetworkStream = client.GetStream()
+                    Dim reader As New StreamReader(stream)
+                    Dim name As String = reader.ReadLine().Split(" "c)(1).Substring(1)
+                    While reader.ReadLine() <> ""
+                    End While
+                    SyncLock requested
+                        requested.Add(name)
+                    End SyncLock
+                    Dim status As String = If(served.ContainsKey(name), "200 OK", "404 Not Found")
+                    Dim body As String = If(served.ContainsKey(name), served(name), status)
+                    Dim bytes As Byte() = Text.Encoding.UTF8.GetBytes("HTTP/1.1 " & status & vbCrLf & "Transfer-Encoding: chunked" & vbCrLf & "Connection: close" & vbCrLf & vbCrLf &
+                        Hex(Text.Encoding.UTF8.GetByteCount(body)) & vbCrLf & body & vbCrLf & If(cut.Remove(name), "", "0" & vbCrLf & vbCrLf))
+                    stream.Write(bytes, 0, bytes.Length)
+                End Using
             End While
-        Catch ex As HttpListenerException
+        Catch ex As SocketException
         Catch ex As ObjectDisposedException
         End Try
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        server.Close()
+        server.Stop()
         Directory.Delete(app, True)
     End Sub
 
@@ -160,6 +163,16 @@ Public Class UpdaterTests
         Assert.Equal("help.txt 2", Installed("help.txt"))
         Assert.DoesNotContain("x.txt", requested)
         Assert.False(IO.File.Exists(Path.Combine(app, "x.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub AFileBrokenOffIsFetchedAgainAndOneNotFetchedLeavesTheListAsItWas()
+        Lists({"help.txt=1", "gone.txt=1"}, {"help.txt=2", "gone.txt=2"})
+        served.Remove("gone.txt")
+        cut.Add("help.txt")
+        Run("0", "1", "X")
+        Assert.Equal("help.txt 2", Installed("help.txt"))
+        Assert.Equal(UpdateList({"help.txt=1", "gone.txt=1"}), Installed("UpdateList.xml"))
     End Sub
 
     <Fact>
