@@ -294,7 +294,6 @@ Partial Public Class FrmUpdate
         Dim e As IDictionaryEnumerator = UpdateDownList.GetEnumerator
         Dim i As Integer = 0
         Dim ischeck As Boolean = True
-        Dim allDown As Boolean = True
         While e.MoveNext
 
             Dim de As DictionaryEntry = CType(e.Current, DictionaryEntry)
@@ -312,8 +311,9 @@ Partial Public Class FrmUpdate
             End If
 
             If (ischeck = False) Then   'Delete不存在的文件
-                allDown = False
                 Try
+                    '有文件没下载成功时不装新的列表，下次再下载它
+                    File.Delete(DownFliePath & "UpdateList.xml")
                     If (System.IO.File.Exists(de.Value.ToString()) = True) Then
                         Kill(de.Value.ToString())
 
@@ -329,8 +329,6 @@ Partial Public Class FrmUpdate
         End While
 
         Try
-            '有文件没下载成功时不装新的列表，下次再下载它
-            If Not allDown Then File.Delete(DownFliePath & "UpdateList.xml")
             '复制目录结构和文件
             Dim root As New DirectoryInfo(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\UpdateFile\")
             Dim myroot As New DirectoryInfo(If(Application.StartupPath.EndsWith("\") = True, Application.StartupPath.Substring(0, Application.StartupPath.Length - 1), Application.StartupPath) & "\")
