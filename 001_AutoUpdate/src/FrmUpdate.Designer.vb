@@ -177,7 +177,7 @@ Partial Public Class FrmUpdate
         Me.linkLabel1.TabIndex = 11
         Me.linkLabel1.TabStop = True
         Me.linkLabel1.Text = "点击这里从网上下载最新安装版"
-        AddHandler Me.linkLabel1.Click, AddressOf Me.Label4_Click
+        AddHandler Me.linkLabel1.Click, AddressOf Me.linkLabel1_Click
         '
         'FrmUpdate
         '

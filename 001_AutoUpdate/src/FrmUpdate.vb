@@ -55,13 +55,13 @@ Partial Public Class FrmUpdate
     Private DownFliePath As String
     Private DowntheNodeList As XmlNodeList
     Private LastUpdateTime As String
-    Private m As Integer
+    Private TickCount As Integer
     Private meText As String
 
     Private SoftName As String
     Private T As Thread
     '下载次数
-    Private s As Integer
+    Private DownCount As Integer
 
     Private theNodeList As XmlNodeList
     Private UpdateDownList As Collections.Specialized.OrderedDictionary
@@ -78,8 +78,8 @@ Partial Public Class FrmUpdate
 
         End If
         ReadXml()
-        s = 0
-        Label1.Text = "" & meText & "在线升级"
+        DownCount = 0
+        Label1.Text = meText & "在线升级"
 
         Label3.Text = "正在获取最新文件,请稍等..."
 
@@ -92,18 +92,18 @@ Partial Public Class FrmUpdate
         T.Start()
     End Sub
 
-    Public Delegate Sub AddItemCallback(ByVal Str1 As Integer, ByVal Str2 As String, ByVal Str3 As String)
+    Public Delegate Sub AddItemCallback(ByVal n As Integer, ByVal readSize As String, ByVal totalSize As String)
 
-    Private Sub AddItem(ByVal Str1 As Integer, ByVal Str2 As String, ByVal Str3 As String)
+    Private Sub AddItem(ByVal n As Integer, ByVal readSize As String, ByVal totalSize As String)
         Try
 
             Application.DoEvents()
             If Label1.InvokeRequired Then
                 Dim d As AddItemCallback = New AddItemCallback(AddressOf AddItem)
 
-                Me.Invoke(d, New Object() {Str1, Str2, Str3})
+                Me.Invoke(d, New Object() {n, readSize, totalSize})
             Else
-                If Str1 = 999 Then
+                If n = 999 Then
                     For i As Integer = 0 To DowntheNodeList.Count() - 1
                         Dim Name As String = DowntheNodeList.Item(i).Item("Name").InnerText
                         Dim ver As String = DowntheNodeList.Item(i).Item("Ver").InnerText
@@ -135,11 +135,11 @@ Partial Public Class FrmUpdate
                     Label3.Text = "点击下一步将开始下载更新文件..."
                     Button2.Enabled = True
                     BeginUpdateFiles()
-                ElseIf Str1 = 888 Then
+                ElseIf n = 888 Then
                     Timer1.Enabled = False
-                ElseIf Str3 > 0 Then '服务器没给长度(-1)时不显示进度
-                    Lv_List.Items.Item(Str1).SubItems.Item(3).Text = (Mid(Str2 / Str3 * 100, 1, 5) & "%")
-                    ProgressBar1.Value = Str2 / Str3 * 100
+                ElseIf totalSize > 0 Then '服务器没给长度(-1)时不显示进度
+                    Lv_List.Items.Item(n).SubItems.Item(3).Text = (Mid(readSize / totalSize * 100, 1, 5) & "%")
+                    ProgressBar1.Value = readSize / totalSize * 100
                 End If
             End If
 
@@ -198,7 +198,6 @@ Partial Public Class FrmUpdate
         While e.MoveNext
             Dim de As DictionaryEntry = CType(e.Current, DictionaryEntry)
             Dim href As String = CStr(de.Key).ToLower()
-            Dim zcname As String = SoftName.ToLower()
             If href.Contains(SoftName.ToLower() & ".exe") OrElse _
                 href.Contains(".rsm") OrElse _
                 href.Contains(".dll") Then
@@ -378,15 +377,15 @@ Partial Public Class FrmUpdate
 
 
         Try
-            Dim href As String
-            href = (DownFliePath & "UpdateList.xml")
-            DownFile(Updateserver & "UpdateList.xml", href, 888)
+            Dim savePathname As String
+            savePathname = (DownFliePath & "UpdateList.xml")
+            DownFile(Updateserver & "UpdateList.xml", savePathname, 888)
             Dim xml As New XmlDocument
             xml.XmlResolver = Nothing
-            xml.Load(href)
+            xml.Load(savePathname)
             DowntheNodeList = xml.SelectNodes("/AutoUpdater/Files")
-            s = (s + 1)
-            If (s <= 1) Then
+            DownCount = (DownCount + 1)
+            If (DownCount <= 1) Then
                 AddItem(999, "", "")
             End If
         Catch e As Exception
@@ -395,7 +394,7 @@ Partial Public Class FrmUpdate
     End Sub
 
 
-    Private Sub Label4_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub linkLabel1_Click(ByVal sender As Object, ByVal e As EventArgs)
         '访问软件主页
         Dim xmlcomcell As New XmlDocument
         xmlcomcell.XmlResolver = Nothing
@@ -419,9 +418,7 @@ Partial Public Class FrmUpdate
             Me.Updateserver = mydocument.Item("AutoUpdater").Item("Updateserver").InnerText
             Me.LastUpdateTime = mydocument.Item("AutoUpdater").Item("LastUpdateTime").InnerText
             theNodeList = mydocument.SelectNodes("/AutoUpdater/Files")
-            Dim theCnt As Integer = (theNodeList.Count - 1)
-            Dim i As Integer
-            For i = 0 To theCnt
+            For i As Integer = 0 To theNodeList.Count - 1
                 Dim fName As String = theNodeList.Item(i).Item("Name").InnerText
                 Dim ver As String = theNodeList.Item(i).Item("Ver").InnerText
                 Updatelist.Add(fName, ver)
@@ -432,9 +429,9 @@ Partial Public Class FrmUpdate
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs)
-        m = m + 1
-        Label3.Text = "正在获取更新列表,请稍等..." & m
-        If (m > 40) Then
+        TickCount = TickCount + 1
+        Label3.Text = "正在获取更新列表,请稍等..." & TickCount
+        If (TickCount > 40) Then
 
             Label3.Text = "网络出错,或是更新服务器未打开,请稍后再试..."
         End If
