@@ -101,15 +101,14 @@ namespace SetSelectPara
             // The trailing backslash is removed from the startup path, so that appending
             // "\\SearchCom.mdb" gives exactly one separator. For example, "C:\\App\\" becomes
             // "C:\\App\\SearchCom.mdb".
-            string strRootPath = System.Windows.Forms.Application.StartupPath.EndsWith("\\") ? System.Windows.Forms.Application.StartupPath.Substring(0, System.Windows.Forms.Application.StartupPath.Length - 1) : System.Windows.Forms.Application.StartupPath;
+            string strRootPath = Application.StartupPath.EndsWith("\\") ? Application.StartupPath.Substring(0, Application.StartupPath.Length - 1) : Application.StartupPath;
 
 
             // The Jet OLE DB 4.0 provider is 32-bit only, so the process has to run as x86 to open
             // the mdb file.
-            string constr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + strRootPath.ToString() + "\\SearchCom.mdb;Persist Security Info=True";
-            m_strConString = constr;
+            m_strConString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + strRootPath + "\\SearchCom.mdb;Persist Security Info=True";
             // The page loaded here comes from the source folder under the application directory.
-            webBrowser1.Navigate(strRootPath.ToString() + "\\source\\ComSearchInfo.html");
+            webBrowser1.Navigate(strRootPath + "\\source\\ComSearchInfo.html");
             // The grid is set up before m_isTask is assigned, so InitGrid sees the default value
             // 0.
             InitGrid();
