@@ -130,20 +130,14 @@ Public Class UpdaterTests
         Assert.Equal("", Started())
     End Sub
 
-    <Fact>
-    Public Sub ShownItUpdatesAndHandsTheThirdArgumentToTheMainProgram()
+    <Theory>
+    <InlineData("1", "X")>
+    <InlineData("0", Nothing)>
+    Public Sub ItUpdatesAndStartsTheMainProgramOnlyWhenShown(shown As String, startedWith As String)
         Lists({"help.txt=1"}, {"help.txt=2"})
-        Run("1", "1", "X")
+        Run(shown, "1", "X")
         Assert.Equal("help.txt 2", Installed("help.txt"))
-        Assert.Equal("X", Started())
-    End Sub
-
-    <Fact>
-    Public Sub HiddenItUpdatesWithoutStartingTheMainProgram()
-        Lists({"help.txt=1"}, {"help.txt=2"})
-        Run("0", "1", "X")
-        Assert.Equal("help.txt 2", Installed("help.txt"))
-        Assert.Null(Started())
+        Assert.Equal(startedWith, Started())
     End Sub
 
     <Theory>
